@@ -123,10 +123,7 @@ Public Class Achievements
                     TimeAchievements.RemoveAt(x)
                     DrawAchievements.RemoveAt(x)
                     ' Stepping back lets the next pass read the entry that slid into slot x.
-                    ' When the first notice expires, the remaining ones are not drawn until
-                    ' the next call.
                     x -= 1
-                    If x < 0 Then Return
                 End If
             Next
         End If

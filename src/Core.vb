@@ -26,6 +26,7 @@ Public Class GameController
     Inherits Game
 
     Private Graphics As GraphicsDeviceManager
+    Private SavePath As String = Path.Combine(AppContext.BaseDirectory, "Save")
 
     Public Sub New()
         Graphics = New GraphicsDeviceManager(Me)
@@ -41,6 +42,11 @@ Public Class GameController
         mainFont = Content.Load(Of SpriteFont)("Fonts\mainFont")
         miniFont = Content.Load(Of SpriteFont)("Fonts\miniFont")
         windowSize = GraphicsDevice.Viewport.Bounds
+        Achievements.Initialize()
+        Directory.CreateDirectory(SavePath)
+        Achievements.LoadAchievements(SavePath)
+        ' The player has been given a first Pokémon.
+        Achievements.Input({2}, "")
     End Sub
 
     Protected Overrides Sub Update(ByVal gameTime As GameTime)
@@ -53,8 +59,14 @@ Public Class GameController
         GraphicsDevice.Clear(Color.CornflowerBlue)
         SpriteBatch.Begin()
         SpriteBatch.DrawString(mainFont, "Pokémon battle", New Vector2(20, 20), Color.White)
+        Achievements.Draw()
         SpriteBatch.End()
         MyBase.Draw(gameTime)
+    End Sub
+
+    Protected Overrides Sub OnExiting(ByVal sender As Object, ByVal args As ExitingEventArgs)
+        File.WriteAllText(SavePath & "\achievements.dat", Achievements.SaveAchievements())
+        MyBase.OnExiting(sender, args)
     End Sub
 
 End Class
