@@ -76,7 +76,7 @@ Namespace Attacks.Bug
             _2._5DHero.Battle.BattleArguments.Add(target & "|" & RestoreQuantity.ToString)
 
             _2._5DHero.Battle.BattleSteps.Add("Message")
-            _2._5DHero.Battle.BattleArguments.Add(pokeUser.GetDisplayName & " had its~energy drained!")
+            _2._5DHero.Battle.BattleArguments.Add(pokeToTarget.GetDisplayName & " had its~energy drained!")
         End Sub
 
     End Class
@@ -165,11 +165,11 @@ Namespace Attacks.Bug
             ' Volatiles twice.
             If PokeBeingTrapped.Volatiles.Contains(Pokemon.VolatileStatus.Trapped) Then
                 _2._5DHero.Battle.BattleSteps.Add("Message")
-                _2._5DHero.Battle.BattleArguments.Add(PokeBeingTrapped.GetDisplayName & "is~already trapped!")
+                _2._5DHero.Battle.BattleArguments.Add(PokeBeingTrapped.GetDisplayName & " is~already trapped!")
             Else
                 PokeBeingTrapped.Volatiles.Add(Pokemon.VolatileStatus.Trapped)
                 _2._5DHero.Battle.BattleSteps.Add("Message")
-                _2._5DHero.Battle.BattleArguments.Add(PokeBeingTrapped.GetDisplayName & "can no~longer escape!")
+                _2._5DHero.Battle.BattleArguments.Add(PokeBeingTrapped.GetDisplayName & " can no~longer escape!")
             End If
         End Sub
 

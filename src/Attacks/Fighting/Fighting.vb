@@ -82,9 +82,8 @@ Namespace Attacks.Fighting
         ''' 200; 20 of 100 gives 100; full HP gives 20.
         ''' </summary>
         Public Overrides Function GetPower(user As Pokemon, foe As Pokemon) As Integer
-            ' CInt rounds to the nearest whole number instead of truncating, so 4.6% becomes 5 and
-            ' lands in the 150 band instead of 200.
-            Dim amount As Integer = CInt((user.HP / user.MaxHP) * 100)
+            ' The percentage is truncated, so 4.6% stays in the 200 band below 5%.
+            Dim amount As Integer = user.HP * 100 \ user.MaxHP
             If amount < 5 Then
                 Return 200
             ElseIf amount >= 5 And amount < 11 Then
