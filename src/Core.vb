@@ -62,7 +62,8 @@ Public Class GameController
                                      .PokedexEntry = New PokedexEntry With {.Weight = 6}, .Moves = NewMoves()}
         Dim Opp As New Pokemon With {.Name = "Heracross", .Level = 25, .MaxHP = 80, .HP = 80, .Attack = 45, .Defense = 38, .SpAttack = 25, .SpDefense = 40,
                                      .PokedexEntry = New PokedexEntry With {.Weight = 54}, .Moves = NewMoves()}
-        Return New Battle(Own, Opp)
+        Dim Trainer As New TrainerNPC(0, 0, 0, {}, "", 0, 0, "", Vector3.One, "Bug Catcher Ben", 1, "", New List(Of Rectangle), Vector3.One)
+        Return New Battle(Own, Opp, Trainer)
     End Function
 
     Private Shared Function NewMoves() As List(Of Attack)

@@ -41,6 +41,11 @@ Public Class BattleTests
     End Function
 
     <Fact>
+    Public Sub BattleOpensWithTheTrainersChallenge()
+        Assert.Equal("Bug Catcher Ben wants to battle!", GameController.NewBattle().Messages.First())
+    End Sub
+
+    <Fact>
     Public Sub FuryCutterDoublesItsPowerUpTo160()
         Dim Battle As Battle = NewBattle()
         Assert.Equal({22, 42, 82, 162, 162}, Enumerable.Range(1, 5).Select(Function(i) Use(Of FuryCutterAttack)(Battle)))
@@ -152,7 +157,7 @@ Public Class BattleTests
         Battle.GetOppPokemon().HP = 1
         Battle.DoTurn(OwnMove(Of UTurnAttack)(Battle))
         Battle.DoTurn(OwnMove(Of UTurnAttack)(Battle))
-        Assert.Equal({"Pikachu used U-Turn!", "Heracross fainted!"}, Battle.Messages)
+        Assert.Equal({"Pikachu used U-Turn!", "Heracross fainted!"}, Battle.Messages.Skip(1))
         Assert.True(Battle.IsOver)
         Battle = NewBattle(New DragonClawAttack())
         Battle.GetOwnPokemon().HP = 0

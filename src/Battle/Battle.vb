@@ -34,11 +34,15 @@ Public Class Battle
     Public Animations As New List(Of BattleAnimation)
     Public IsOver As Boolean = False
 
-    Public Sub New(ByVal Own As Pokemon, ByVal Opp As Pokemon)
+    ''' <summary>
+    ''' Opp belongs to Owner; a trainer opens the battle with its challenge.
+    ''' </summary>
+    Public Sub New(ByVal Own As Pokemon, ByVal Opp As Pokemon, ByVal Owner As NPC)
         OwnPokemon = Own
         OppPokemon = Opp
         BattleSteps.Clear()
         BattleArguments.Clear()
+        If Owner.IsTrainer Then Messages.Add(Owner.Name & " wants to battle!")
     End Sub
 
     ''' <summary>
