@@ -25,14 +25,13 @@ End Module
 Public Class GameController
     Inherits Game
 
-    Private Graphics As GraphicsDeviceManager
     Private SavePath As String = Path.Combine(AppContext.BaseDirectory, "Save")
     Private Battle As Battle
     Private Selected As Integer = 0
     Private LastKeys As KeyboardState
 
     Public Sub New()
-        Graphics = New GraphicsDeviceManager(Me)
+        Dim Graphics As New GraphicsDeviceManager(Me)
         Graphics.PreferredBackBufferWidth = 1024
         Graphics.PreferredBackBufferHeight = 600
         Content.RootDirectory = "Content"
