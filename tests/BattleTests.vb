@@ -1,9 +1,3 @@
-Imports _2._5DHero.Attacks.Bug
-Imports _2._5DHero.Attacks.Dark
-Imports _2._5DHero.Attacks.Dragon
-Imports _2._5DHero.Attacks.Electric
-Imports _2._5DHero.Attacks.Fighting
-
 Public Class BattleTests
 
     ''' <summary>
