@@ -62,7 +62,7 @@ Public Class Battle
     End Sub
 
     Private Sub UseAttack(ByVal User As Pokemon, ByVal Move As Attack)
-        If IsOver Or User.HP = 0 Then Return
+        If User.HP = 0 Then Return
         Dim Foe As Pokemon = If(User Is OwnPokemon, OppPokemon, OwnPokemon)
         Messages.Add(User.GetDisplayName() & " used " & Move.Name & "!")
         For Hit = 1 To Move.GetTimesUse()
