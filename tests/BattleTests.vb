@@ -128,7 +128,7 @@ Public Class BattleTests
     End Sub
 
     <Fact>
-    Public Sub StringShotLowersSpeedWithAFallingAnimation()
+    Public Sub StatDropsFromStringShotAlwaysWithAFallingAnimationAndFromCrunchByChance()
         Dim Battle As Battle = NewBattle(New DragonClawAttack())
         Use(Of StringShotAttack)(Battle)
         Assert.Equal(-1, Battle.GetOppPokemon().StatChanges("Speed"))
@@ -136,6 +136,12 @@ Public Class BattleTests
         Dim Animation As BattleAnimation = Assert.Single(Battle.Animations)
         Assert.Same(Battle.OppBill, Animation.PokeBill)
         Assert.Equal(-1, Animation.Direction)
+        Random = New System.Random(1)
+        Battle = NewBattle()
+        For i = 1 To 1000
+            Use(Of CrunchAttack)(Battle)
+        Next
+        Assert.InRange(Battle.GetOppPokemon().StatChanges("Defense"), -260, -140)
     End Sub
 
     <Fact>

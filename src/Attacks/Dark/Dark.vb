@@ -32,9 +32,12 @@ Namespace Attacks.Dark
 
         Public Overrides Sub UseSpecialAttack(Battle As Battle, target As String)
             ' Uses the same target|stat|change|move ID argument format as String Shot and Flash.
-            Dim action As String = target & "|Defense|-1|" & Me.ID.ToString
-            _2._5DHero.Battle.BattleSteps.Add("ChangeStat")
-            _2._5DHero.Battle.BattleArguments.Add(action)
+            ' Like Flash, the Defense drop happens only when the roll passes, on 20 of 100 values.
+            If Random.Next(0, 100) < EffectChance Then
+                Dim action As String = target & "|Defense|-1|" & Me.ID.ToString
+                _2._5DHero.Battle.BattleSteps.Add("ChangeStat")
+                _2._5DHero.Battle.BattleArguments.Add(action)
+            End If
         End Sub
 
     End Class
