@@ -8,7 +8,7 @@ Imports Microsoft.Xna.Framework.Graphics
 ''' </summary>
 Public Class Achievements
 
-    Public Shared g As New List(Of Achievement)
+    Public Shared AchievementList As New List(Of Achievement)
     ''' <summary>
     ''' DrawAchievements and TimeAchievements are parallel lists: entry x of each belongs to the
     ''' same notice, so they must always be added to and removed from together.
@@ -21,31 +21,31 @@ Public Class Achievements
         ' instead of duplicating them.
         DrawAchievements.Clear()
         TimeAchievements.Clear()
-        g.Clear()
+        AchievementList.Clear()
         ' Index must be unique, because the save file, Input and HandleInput all match on it.
         ' Icons are 16x16 cells of one sheet, and a cell's X is not Index*16: Index 1 uses 32
         ' and Index 2 uses 16.
-        g.Add(New Achievement(
+        AchievementList.Add(New Achievement(
             "Start up.",
             Textures.GetTexture("GUI\achievements", New Rectangle(0, 0, 16, 16), ""),
             0,
             "Open the inventory."))
-        g.Add(New Achievement(
+        AchievementList.Add(New Achievement(
             "To the Kurt!",
             Textures.GetTexture("GUI\achievements", New Rectangle(32, 0, 16, 16), ""),
             1,
             "Pick an Apricorn from" & vbCrLf & "a tree."))
-        g.Add(New Achievement(
+        AchievementList.Add(New Achievement(
             "Hardest decision.",
             Textures.GetTexture("GUI\achievements", New Rectangle(16, 0, 16, 16), ""),
             2,
             "Get your first" & vbCrLf & "Pokémon."))
-        g.Add(New Achievement(
+        AchievementList.Add(New Achievement(
             "Green Thump.",
             Textures.GetTexture("GUI\achievements", New Rectangle(48, 0, 16, 16), ""),
             3,
             "Plant a berry into" & vbCrLf & "loamy soil."))
-        g.Add(New Achievement(
+        AchievementList.Add(New Achievement(
             "Next level!",
             Textures.GetTexture("GUI\achievements", New Rectangle(64, 0, 16, 16), ""),
             4,
@@ -58,21 +58,21 @@ Public Class Achievements
     ''' </summary>
     Public Shared Sub LoadAchievements(ByVal savePath As String)
         If Not File.Exists(savePath & "\achievements.dat") Then File.WriteAllText(savePath & "\achievements.dat", "")
-        Dim sr() As String = File.ReadAllLines(savePath & "\achievements.dat")
-        For Each Strings As String In sr
+        Dim Lines() As String = File.ReadAllLines(savePath & "\achievements.dat")
+        For Each Line As String In Lines
             ' Drops the first and last character of each line, which are the braces
             ' SaveAchievements wraps around every entry.
-            Strings = Strings.Remove(0, 1)
-            Strings = Strings.Remove(Strings.Length - 1, 1)
+            Line = Line.Remove(0, 1)
+            Line = Line.Remove(Line.Length - 1, 1)
             ' The fields are index, unlocked and data, separated by "|". A line whose index
             ' matches no achievement changes nothing.
-            Dim AchievementIndex As Integer = Strings.GetSplit(0, "|")
-            Dim value As Boolean = Strings.GetSplit(1, "|")
-            Dim values As String = Strings.GetSplit(2, "|")
-            For Each Achievement As Achievement In g
+            Dim AchievementIndex As Integer = Line.GetSplit(0, "|")
+            Dim IsUnlocked As Boolean = Line.GetSplit(1, "|")
+            Dim Data As String = Line.GetSplit(2, "|")
+            For Each Achievement As Achievement In AchievementList
                 If Achievement.Index = AchievementIndex Then
-                    Achievement.Data = values
-                    Achievement.Unlocked = value
+                    Achievement.Data = Data
+                    Achievement.Unlocked = IsUnlocked
                 End If
             Next
         Next
@@ -84,9 +84,9 @@ Public Class Achievements
     ''' </summary>
     Public Shared Function SaveAchievements() As String
         Dim Data As String = ""
-        For Each Achievement As Achievement In g
-            If g.IndexOf(Achievement) <> 0 Then Data += vbCrLf
-            Data += "{" & Achievement.Index.ToString & "|" & CBool(Achievement.Unlocked).ToNumberString & "|" & Achievement.Data & "}"
+        For Each Achievement As Achievement In AchievementList
+            If AchievementList.IndexOf(Achievement) <> 0 Then Data += vbCrLf
+            Data += "{" & Achievement.Index.ToString & "|" & Achievement.Unlocked.ToNumberString & "|" & Achievement.Data & "}"
         Next
 
         Return Data
@@ -97,7 +97,7 @@ Public Class Achievements
     ''' nothing.
     ''' </summary>
     Public Shared Sub Input(ByVal AchievementIndex() As Integer, ByVal value As String)
-        For Each Achievement As Achievement In Achievements.g
+        For Each Achievement As Achievement In Achievements.AchievementList
             If AchievementIndex.Contains(Achievement.Index) Then
                 Achievement.HandleInput(value)
             End If

@@ -63,7 +63,7 @@ Public Class AchievementsTests
                          Achievements.Initialize()
                          Achievements.Input({1, 3}, "")
                          Achievements.Input({1}, "")
-                         Assert.Equal({False, True, False, True, False}, Achievements.g.Select(Function(a) a.Unlocked))
+                         Assert.Equal({False, True, False, True, False}, Achievements.AchievementList.Select(Function(a) a.Unlocked))
                          Dim Data() As Color = Render()
                          Assert.True(SlotDrawn(Data, 0) And SlotDrawn(Data, 1))
                          Assert.False(SlotDrawn(Data, 2))
