@@ -70,7 +70,7 @@ Public Class Attack
         Return Power
     End Function
 
-    Public Overridable Sub DidDamage(ByVal Battle As Battle, ByVal target As String, ByVal damage As Integer)
+    Public Overridable Sub DidDamage(ByVal Battle As Battle, ByVal userSide As String, ByVal damage As Integer)
     End Sub
 
     Public Overridable Function GetTimesUse() As Integer

@@ -57,23 +57,20 @@ Namespace Attacks.Bug
         ''' Heals half the damage dealt, rounded down, with a minimum of 1. For example, 7 damage
         ''' heals 3, and 1 or 0 damage still heals 1.
         ''' </summary>
-        Public Overrides Sub DidDamage(Battle As Battle, target As String, damage As Integer)
+        Public Overrides Sub DidDamage(Battle As Battle, userSide As String, damage As Integer)
             Dim RestoreQuantity As Integer = CInt(Math.Floor(damage / 2))
             If RestoreQuantity <= 0 Then RestoreQuantity = 1
             Dim pokeToTarget As Pokemon
-            Dim pokeUser As Pokemon
-            If target = "0" Then
+            If userSide = "0" Then
                 pokeToTarget = Battle.GetOppPokemon()
-                pokeUser = Battle.GetOwnPokemon()
             Else
                 pokeToTarget = Battle.GetOwnPokemon()
-                pokeUser = Battle.GetOppPokemon()
             End If
 
             ' GainHP is queued ahead of the drain message, so the two steps are queued in that
             ' order.
             _2._5DHero.Battle.BattleSteps.Add("GainHP")
-            _2._5DHero.Battle.BattleArguments.Add(target & "|" & RestoreQuantity.ToString)
+            _2._5DHero.Battle.BattleArguments.Add(userSide & "|" & RestoreQuantity.ToString)
 
             _2._5DHero.Battle.BattleSteps.Add("Message")
             _2._5DHero.Battle.BattleArguments.Add(pokeToTarget.GetDisplayName & " had its~energy drained!")
@@ -193,13 +190,8 @@ Namespace Attacks.Bug
         End Sub
 
         Public Overrides Function GetAnimationsHit(Defender As PokeBill, Flipped As Boolean) As System.Collections.Generic.List(Of BattleAnimation)
-            Dim animations As New List(Of BattleAnimation)
-
-            ' The empty list created above is replaced, so the hit animation is only the stat-drop
-            ' effect.
-            animations = GetStatChangeAnimation(Defender, -1)
-
-            Return animations
+            ' The hit animation is only the stat-drop effect.
+            Return GetStatChangeAnimation(Defender, -1)
         End Function
 
     End Class

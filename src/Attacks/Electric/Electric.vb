@@ -109,12 +109,7 @@ Namespace Attacks.Electric
         End Sub
 
         Public Overrides Function GetAnimationsHit(Defender As PokeBill, Flipped As Boolean) As System.Collections.Generic.List(Of BattleAnimation)
-            Dim animations As New List(Of BattleAnimation)
-
-            ' The empty list created above is replaced by the stat-drop animation.
-            animations = GetStatChangeAnimation(Defender, -1)
-
-            Return animations
+            Return GetStatChangeAnimation(Defender, -1)
         End Function
 
     End Class
